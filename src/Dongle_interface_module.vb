@@ -19,6 +19,11 @@ Module Dongle_interface_module
 		Const MAX_NUM_ERROR_MESSAGE_CHARS As Integer = 100
 
 		Public Const FTC_SUCCESS As Integer = 0
+		Public Const FTC_TRUE As Boolean = True
+		Public Const FTC_FALSE As Boolean = False
+		Public Const FTC_DIRECTION_OUT As Boolean = True
+		Public Const FTC_LEVEL_HIGH As Boolean = True
+		Public Const FTC_LEVEL_LOW As Boolean = False
 
 	Private GPIOL As FTC_GPIO_T
 	Private GPIOH As FTC_GPIO_T

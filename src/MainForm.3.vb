@@ -106,26 +106,26 @@ Partial Public Class MainForm
         Dim ClockFrequency As Long = 0
 
         ftStatus = MyDll.JTAG_GetNumDevices(j)
-        If (ftStatus = FT_OK) And (j > 0) Then
+        If (ftStatus = FTC_SUCCESS) And (j > 0) Then
             ' Only one or two dongles are handled, and the device at index j - 1 is the one
             ' opened.
             If (j <= 2) Then
                 ftStatus = MyDll.JTAG_GetDeviceNameLocID(CInt(j - 1), DeviceName, 100, LocIdVal)
-                If ftStatus = FT_OK Then
+                If ftStatus = FTC_SUCCESS Then
                     ftStatus = MyDll.JTAG_OpenEx(DeviceName, CInt(LocIdVal), ftHandle)
                     LabelDeviceName.Text = DeviceName
                 End If
             End If
-            If ((ftHandle <> 0) And (ftStatus = FT_OK)) Then
+            If ((ftHandle <> 0) And (ftStatus = FTC_SUCCESS)) Then
                 ftStatus = MyDll.JTAG_InitDevice(CInt(ftHandle), 0)
-                If ftStatus = FT_OK Then
+                If ftStatus = FTC_SUCCESS Then
                     ftStatus = MyDll.JTAG_GetClock(0, ClockFrequency)
                 End If
-                If ftStatus = FT_OK Then
-                    If ftStatus = FT_OK Then
+                If ftStatus = FTC_SUCCESS Then
+                    If ftStatus = FTC_SUCCESS Then
                         ftStatus = MyDll.JTAG_SetClock(CInt(ftHandle), 0, ClockFrequency)
                     End If
-                    If ftStatus = FT_OK Then
+                    If ftStatus = FTC_SUCCESS Then
                         ' Connect returns True only when exactly one device was found.
                         If j = 1 Then
                             Connect = True
@@ -149,7 +149,7 @@ Partial Public Class MainForm
         ftStatus = MyDll.JTAG_ClearCmdSequence()
         ftStatus = MyDll.JTAG_AddReadCmd(False, 64, 2)
 
-        If ftStatus = FT_OK Then
+        If ftStatus = FTC_SUCCESS Then
             ftStatus = MyDll.JTAG_ExecuteCmdSequence(ftHandle, ReadCmdSequenceDataBuffer, NumBytesReturned)
             ' Accepts 4 to 32 bytes in whole words, so 1 to 8 IDs. For example, 12 bytes gives
             ' three entries.
@@ -439,6 +439,30 @@ Partial Public Class MainForm
 
         GroupBoxDongle.Enabled = True
         StatusLabelProgress.Text = CStr(IIf(AbortBar, TextMsgSaveAborted.Text, TextMsgSavedOK.Text))
+    End Sub
+
+    '       once filename is chosen, VerifyFlash(filename)
+    '           compares the file with the flash range on the target, as many words as WriteFlash programs.
+    Private Sub VerifyFlash(ByVal filename As String)
+        Operation = operations.Idle
+        Dim b() As Byte = Nothing
+        Dim NumBytes As UInteger
+        ' No more of the file than the range holds, counted in words as FlashWrite_File counts them.
+        If Not LoadFile(filename, b, CUInt(NumericUpDownRangeKb.Value * 1024), NumBytes) Then Exit Sub
+        Dim NumWords As UInteger = (NumBytes + 1UI) \ 4UI
+        Dim Fl(CInt(NumWords)) As UInteger
+
+        Me.Refresh()
+        StatusProgressBar1.Maximum = CInt(NumWords)
+        StatusLabelProgress.Text = TextMsgVerifying.Text
+        StatusProgressBar1.Value = 0
+        StatusStrip1.Refresh()
+        GroupBoxDongle.Enabled = False
+        Me.Cursor = Cursors.WaitCursor
+        Dim Same As Boolean = (UInt32.MaxValue = AhbReadVerifyWords(unhex(TextBoxRangeStart.Text), CInt(NumWords), Fl, AbortBar, b, filename, StatusProgressBar1))
+        Me.Cursor = Cursors.Default
+        GroupBoxDongle.Enabled = True
+        StatusLabelProgress.Text = CStr(IIf(AbortBar, TextMsgVerifyAborted.Text, IIf(Same, TextMsgVerifiedOK.Text, TextMsgVerifyFail.Text)))
     End Sub
 
     Private Sub DoOperation()

@@ -66,6 +66,12 @@ Partial Public Class MainForm
     ''' before the first assignment sees that default.
     ''' </summary>
     Private Operation As operations
+    Private Enum operations
+        Idle
+        WriteFlash
+        SaveFlash
+        VerifyFlash
+    End Enum
     ''' <summary>
     ''' This starts False, so no operation counts as aborted before one has been started.
     ''' </summary>
