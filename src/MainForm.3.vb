@@ -214,6 +214,8 @@ Partial Public Class MainForm
 
     Private Sub MainForm_Closing(sender As Object, e As System.ComponentModel.CancelEventArgs) Handles Me.Closing
         Call Disconnect()
+        My.Settings.RangeStart = TextBoxRangeStart.Text
+        My.Settings.RangeKb = CUInt(NumericUpDownRangeKb.Value)
     End Sub
 
     Private Sub ButtonScan_Click(sender As Object, e As EventArgs) Handles ButtonScan.Click
@@ -343,6 +345,15 @@ Partial Public Class MainForm
         ButtonHalt.Enabled = Not ButtonGo.Enabled
         TextBoxDhcsr.Text = padhex32(Hex(AhbReadDhcsr()))
         Delta()
+    End Sub
+
+    Private Sub CheckBoxRebootHalts_CheckedChanged(sender As Object, e As EventArgs) Handles CheckBoxRebootHalts.CheckedChanged
+        ' Takes effect at the next system reset: the core then halts on its reset vector, or runs.
+        If CheckBoxRebootHalts.Checked Then
+            AhbHaltOnResetVector()
+        Else
+            AhbGoOnResetVector()
+        End If
     End Sub
 
     Private Sub ButtonSize_Click(sender As Object, e As EventArgs) Handles ButtonSize.Click
@@ -568,6 +579,24 @@ Partial Public Class MainForm
         StatusLabelProgress.Text = CStr(IIf(AbortBar, TextMsgEraseAborted.Text, TextMsgErasedOK.Text))
     End Sub
 
+    Private Sub ButtonBlankCheck_Click(sender As Object, e As EventArgs) Handles ButtonBlankCheck.Click
+        Dim RangeAddressStart As UInteger = CUInt(unhex(TextBoxRangeStart.Text))
+        Dim NumWords As Integer = CInt(NumericUpDownRangeKb.Value * 1024 \ 4)
+        Dim Fl(NumWords) As UInteger
+
+        Me.Refresh()
+        StatusLabelProgress.Text = TextMsgBlankChecking.Text
+        StatusProgressBar1.Maximum = NumWords
+        StatusProgressBar1.Value = 0
+        StatusStrip1.Refresh()
+        GroupBoxDongle.Enabled = False
+        Me.Cursor = Cursors.WaitCursor
+        Dim Blank As Boolean = (UInt32.MaxValue = AhbReadCheckWords(RangeAddressStart, NumWords, Fl, AbortBar, StatusProgressBar1))
+        Me.Cursor = Cursors.Default
+        GroupBoxDongle.Enabled = True
+        StatusLabelProgress.Text = CStr(IIf(AbortBar, TextMsgBlankCheckAborted.Text, IIf(Blank, TextMsgBlankCheckOK.Text, TextMsgBlankCheckFail.Text)))
+    End Sub
+
     Private Sub CheckBoxRangeAll_CheckedChanged(sender As System.Object, e As System.EventArgs) Handles CheckBoxRangeAll.CheckedChanged
         If CheckBoxRangeAll.Checked Then
             TextBoxRangeStart.Text = "08000000"
@@ -610,6 +639,70 @@ Partial Public Class MainForm
 
     Private Sub OpenFileDialogVerify_FileOk(sender As System.Object, e As System.ComponentModel.CancelEventArgs) Handles OpenFileDialogVerify.FileOk
         Operation = operations.VerifyFlash
+    End Sub
+
+    '       a .bin file dragged onto the window is programmed, one dragged onto Verify is verified.
+    Private Sub MainForm_DragEnter(sender As Object, e As DragEventArgs) Handles Me.DragEnter, ButtonVerify.DragEnter
+        If e.Data.GetDataPresent(DataFormats.FileDrop) Then e.Effect = DragDropEffects.Copy
+    End Sub
+
+    Private Sub MainForm_DragDrop(sender As Object, e As DragEventArgs) Handles Me.DragDrop, ButtonVerify.DragDrop
+        Dim Files() As String = CType(e.Data.GetData(DataFormats.FileDrop), String())
+        If Files.Length <> 1 Then
+            MsgBox(TextMsgNotASingleFile.Text)
+        ElseIf Not Files(0).ToLower.EndsWith(".bin") Then
+            MsgBox(TextMsgOnlyDropBinFiles.Text)
+        ElseIf sender Is ButtonVerify Then
+            OpenFileDialogVerify.FileName = Files(0)
+            Operation = operations.VerifyFlash
+        ElseIf ButtonOpenFile.Enabled Then
+            OpenFileDialog1.FileName = Files(0)
+            Operation = operations.WriteFlash
+        End If
+    End Sub
+
+    Private Sub CheckBoxFlashProtectRead_CheckedChanged(sender As Object, e As EventArgs) Handles CheckBoxFlashProtectRead.CheckedChanged
+        StatusLabelProgress.Text = CStr(IIf(CheckBoxFlashProtectRead.Checked, TextMsgFlashIsReadProt.Text, TextMsgFlashIsReadable.Text))
+    End Sub
+
+    '       the user's own change: sets the target's read protection to what the box now shows.
+    Private Sub CheckBoxFlashProtectRead_Click(sender As Object, e As EventArgs) Handles CheckBoxFlashProtectRead.Click
+        Me.Cursor = Cursors.WaitCursor
+        FlashWrite_Unlock()
+        ' Erased option bytes (RDP = FF) protect the flash; RDP = A5 unprotects it, and erasing the
+        ' option bytes of a protected chip erases the whole flash.
+        Dim Done As Boolean = OptWrite_EraseBlock()
+        If Done And Not CheckBoxFlashProtectRead.Checked Then
+            OptWrite_Pg(True)
+            ANewWriteMemory1HalfWord(&H1FFFF800UI, &HA5UI)
+            OptWrite_Pg(False)
+        End If
+        FlashWrite_Lock()
+        Me.Cursor = Cursors.Default
+        If Done Then
+            MsgBox(TextBoxRepowerTarget.Text)
+        Else
+            MsgBox(TextMsgFlashIsReadProtUnable.Text)
+            CheckBoxFlashProtectRead.Checked = Not CheckBoxFlashProtectRead.Checked
+        End If
+    End Sub
+
+    Private Sub CheckBoxAutoStart_CheckedChanged(sender As Object, e As EventArgs) Handles CheckBoxAutoStart.CheckedChanged
+        My.Settings.AutoStart = CheckBoxAutoStart.Checked
+    End Sub
+
+    '       each Help item opens its PDF document, from the program's folder, in the system's viewer.
+    Private Sub HelpDocument_Click(sender As Object, e As EventArgs) Handles UserGuideToolStripMenuItem.Click, HowItWorksToolStripMenuItem1.Click, JTAGDeviceInstallationToolStripMenuItem.Click
+        Dim Document As String = CStr(IIf(sender Is UserGuideToolStripMenuItem, "UserGuide.pdf", IIf(sender Is HowItWorksToolStripMenuItem1, "HowItWorks.pdf", "JtagDeviceInstallation.pdf")))
+        Dim FullName As String = Path.Combine(My.Application.Info.DirectoryPath, Document)
+        Try
+            If File.Exists(FullName) Then
+                Process.Start(FullName)
+                Exit Sub
+            End If
+        Catch ex As Exception
+        End Try
+        MsgBox(TextMsgCantOpenPdf.Text & Document)
     End Sub
 
 End Class

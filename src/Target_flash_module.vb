@@ -171,7 +171,7 @@ Finished:
         AhbWriteMemoryWord(Flash_CR, fcr)
         addr32 = ByteAddr32  ' Address of page in "Flash array".
         AhbWriteMemoryWord(Flash_AR, addr32)
-        fcr = 64  '|= FLASH_CR_STRT
+        fcr = 66  ' PER with STRT starts the page erase.
         AhbWriteMemoryWord(Flash_CR, fcr)
 
         flashSr32 = FlashWrite_WaitReady(50)

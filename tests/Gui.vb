@@ -56,19 +56,45 @@ Friend Module Gui
         Loop While Now < until
     End Sub
 
-    ''' <summary>Clicks a button or check box as the user does, and lets the window catch up.</summary>
-    Sub Click(c As ButtonBase)
-        Assert.True(c.Enabled AndAlso c.Visible, c.Name & " is not lit")
-        CallByName(c, "OnClick", CallType.Method, EventArgs.Empty)
-        Pump(50)
+    ''' <summary>Clicks a lit button, check box or menu item as the user does; the window's timer then runs.</summary>
+    Sub Click(c As Object)
+        If TypeOf c Is Control Then Assert.True(c.Enabled AndAlso c.Visible, c.Name & " is not lit")
+        Invoke(c, "OnClick", EventArgs.Empty)
+        Pump(550)
     End Sub
 
+    ''' <summary>Open and Scan, as the user starts; Halt too when halt is True.</summary>
+    Sub OpenAndScan(form As MainForm, Optional halt As Boolean = False)
+        Click(form.ButtonOpen)
+        Click(form.ButtonScan)
+        If halt Then Click(form.ButtonHalt)
+    End Sub
+
+    ''' <summary>Reads bytes from addr through the Read group, and gives the text it shows.</summary>
+    Function Read(form As MainForm, addr As String, bytes As Integer) As String
+        form.TextBoxAddr.Text = addr
+        form.NumericUpDownBytes.Value = bytes
+        Click(form.ButtonRead)
+        Return form.TextBoxData.Text
+    End Function
+
     ''' <summary>Stands for a file dialog: its FileName set and its FileOk raised, as an OK click does.</summary>
-    Sub ChooseFile(dialog As FileDialog, fileName As String, form As MainForm)
+    Sub ChooseFile(dialog As FileDialog, fileName As String)
         dialog.FileName = fileName
         Invoke(dialog, "OnFileOk", New ComponentModel.CancelEventArgs())
         Pump(700)
     End Sub
+
+    ''' <summary>A new .bin file of n bytes, each the low byte of seed plus its index.</summary>
+    Function BinFile(n As Integer, seed As Integer) As String
+        Dim file As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString() & ".bin")
+        Dim b(n - 1) As Byte
+        For i As Integer = 0 To n - 1
+            b(i) = CByte((seed + i) And &HFF)
+        Next
+        IO.File.WriteAllBytes(file, b)
+        Return file
+    End Function
 
     Sub Invoke(target As Object, method As String, ParamArray args() As Object)
         target.GetType().GetMethod(method, BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public).Invoke(target, args)

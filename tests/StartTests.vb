@@ -1,0 +1,15 @@
+Public Class StartTests
+    <Fact>
+    Sub Start_ShowsTheLibraryVersionAndTheStoredSettings()
+        Dim settings = Global.FtcJtagRootNs01.My.MySettings.Default
+        Gui.WithMainForm(Sub(form)
+                             Assert.Equal("FtcJtag64.dll v2.0", form.StatusLabelDllVer.Text)
+                             Assert.Equal("JWorker 1.0.0.11", form.Text)
+                             Assert.Equal(settings.ReadStart, form.TextBoxAddr.Text)
+                             Assert.Equal(settings.RangeKb, form.NumericUpDownRangeKb.Value)
+                             Assert.False(form.GroupBox1.Visible)
+                             Assert.Equal("Closed", form.StatusLabelGo.Text)
+                             Assert.True(form.ButtonOpen.Enabled)
+                         End Sub)
+    End Sub
+End Class
