@@ -63,11 +63,11 @@ Friend Module Gui
         Pump(550)
     End Sub
 
-    ''' <summary>Open and Scan, as the user starts; Halt too when halt is True.</summary>
+    ''' <summary>Open and Scan, as the user starts; with halt, Halt too unless the core is halted.</summary>
     Sub OpenAndScan(form As MainForm, Optional halt As Boolean = False)
         Click(form.ButtonOpen)
         Click(form.ButtonScan)
-        If halt Then Click(form.ButtonHalt)
+        If halt And form.ButtonHalt.Enabled Then Click(form.ButtonHalt)
     End Sub
 
     ''' <summary>Reads bytes from addr through the Read group, and gives the text it shows.</summary>
