@@ -697,7 +697,12 @@ Partial Public Class MainForm
         Dim FullName As String = Path.Combine(My.Application.Info.DirectoryPath, Document)
         Try
             If File.Exists(FullName) Then
-                Process.Start(FullName)
+                ' Mono's shell execute opens no document, so on Unix the desktop's opener is asked.
+                If Environment.OSVersion.Platform = PlatformID.Unix Then
+                    Process.Start("xdg-open", """" & FullName & """")
+                Else
+                    Process.Start(FullName)
+                End If
                 Exit Sub
             End If
         Catch ex As Exception
