@@ -214,6 +214,8 @@ Partial Public Class MainForm
 
     Private Sub MainForm_Closing(sender As Object, e As System.ComponentModel.CancelEventArgs) Handles Me.Closing
         Call Disconnect()
+        My.Settings.ReadStart = TextBoxAddr.Text
+        My.Settings.ReadBytes = CUInt(NumericUpDownBytes.Value)
         My.Settings.RangeStart = TextBoxRangeStart.Text
         My.Settings.RangeKb = CUInt(NumericUpDownRangeKb.Value)
     End Sub
