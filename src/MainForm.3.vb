@@ -432,6 +432,7 @@ Partial Public Class MainForm
         Me.Cursor = Cursors.Default
 
         '       Here is the meat.. actually save the data.
+        Dim Saved As Boolean = True
         If Not AbortBar Then
             Dim buf(CInt(((NumWords * 4) - 1))) As Byte
             Dim jl As Integer
@@ -445,13 +446,14 @@ Partial Public Class MainForm
             Try
                 ' False overwrites an existing file instead of appending to it.
                 My.Computer.FileSystem.WriteAllBytes(filename, buf, False)
-            Catch ex As IOException
+            Catch ex As Exception When TypeOf ex Is IOException OrElse TypeOf ex Is UnauthorizedAccessException
                 MsgBox(TextMsgUnableToWrite.Text + filename)
+                Saved = False
             End Try
         End If
 
         GroupBoxDongle.Enabled = True
-        StatusLabelProgress.Text = CStr(IIf(AbortBar, TextMsgSaveAborted.Text, TextMsgSavedOK.Text))
+        StatusLabelProgress.Text = CStr(IIf(AbortBar, TextMsgSaveAborted.Text, IIf(Saved, TextMsgSavedOK.Text, TextMsgSaveFail.Text)))
     End Sub
 
     '       once filename is chosen, VerifyFlash(filename)
@@ -462,7 +464,7 @@ Partial Public Class MainForm
         Dim NumBytes As UInteger
         ' No more of the file than the range holds, counted in words as FlashWrite_File counts them.
         If Not LoadFile(filename, b, CUInt(NumericUpDownRangeKb.Value * 1024), NumBytes) Then Exit Sub
-        Dim NumWords As UInteger = (NumBytes + 1UI) \ 4UI
+        Dim NumWords As UInteger = (NumBytes + 3UI) \ 4UI
         Dim Fl(CInt(NumWords)) As UInteger
 
         Me.Refresh()
@@ -553,11 +555,11 @@ Partial Public Class MainForm
         GroupBoxDongle.Enabled = False
         Me.Cursor = Cursors.WaitCursor
 
-        FlashWrite_File(filename, AbortBar, CUInt(unhex(TextBoxRangeStart.Text)), DiskFileLengthBytes, StatusProgressBar1)
+        Dim Written As Boolean = FlashWrite_File(filename, AbortBar, CUInt(unhex(TextBoxRangeStart.Text)), DiskFileLengthBytes, StatusProgressBar1)
 
         Me.Cursor = Cursors.Default
         GroupBoxDongle.Enabled = True
-        StatusLabelProgress.Text = CStr(IIf(AbortBar, TextMsgProgrammingAborted.Text, TextMsgProgrammedOK.Text))
+        StatusLabelProgress.Text = CStr(IIf(AbortBar, TextMsgProgrammingAborted.Text, IIf(Written, TextMsgProgrammedOK.Text, TextMsgProgramFail.Text)))
     End Sub
 
     Private Sub ButtonErase_Click(sender As Object, e As EventArgs) Handles ButtonErase.Click
@@ -575,10 +577,10 @@ Partial Public Class MainForm
         StatusStrip1.Refresh()
         GroupBoxDongle.Enabled = False
         Me.Cursor = Cursors.WaitCursor
-        FlashWrite_EraseRange(RangeAddressStart, CUShort(RangeKbBytes), AbortBar, StatusProgressBar1)
+        Dim Erased As Boolean = FlashWrite_EraseRange(RangeAddressStart, CUShort(RangeKbBytes), AbortBar, StatusProgressBar1)
         Me.Cursor = Cursors.Default
         GroupBoxDongle.Enabled = True
-        StatusLabelProgress.Text = CStr(IIf(AbortBar, TextMsgEraseAborted.Text, TextMsgErasedOK.Text))
+        StatusLabelProgress.Text = CStr(IIf(AbortBar, TextMsgEraseAborted.Text, IIf(Erased, TextMsgErasedOK.Text, TextMsgEraseFail.Text)))
     End Sub
 
     Private Sub ButtonBlankCheck_Click(sender As Object, e As EventArgs) Handles ButtonBlankCheck.Click

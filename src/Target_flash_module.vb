@@ -101,11 +101,11 @@ Finished:
     Private Function FlashWrite_2HalfWords_Once(ByVal ByteAddr32 As UInt32, ByVal Data32 As UInt32) As Boolean
         ' Byte addr (not the 16-bit res addr).
         Dim flashSr32 As UInt32
-        ANewWriteMemory2HalfWords(ByteAddr32, Data32)
+        Dim bErr As Boolean = ANewWriteMemory2HalfWords(ByteAddr32, Data32)
         flashSr32 = FlashWrite_WaitReady()
-        ' Success means only that BSY cleared within the default 4 polls. The SR error bits are
-        ' not examined.
-        Return (flashSr32 And 1) = 0  ' Some other error, ignore for now.
+        ' Success needs an OK acknowledge, BSY cleared within the default 4 polls, and neither
+        ' PGERR (bit 2) nor WRPRTERR (bit 4) set.
+        Return Not bErr And (flashSr32 And ((1 << 0) Or (1 << 2) Or (1 << 4))) = 0
 
     End Function
     Public Function FlashWrite_EraseBlock(ByVal ByteAddr32 As UInt32) As Boolean
@@ -262,7 +262,7 @@ Finished:
 
 
         ' The low three bits of the value read back must equal 2 or the write counts as an error.
-        ' Note the sense: this returns True on error, and the caller ignores the result.
+        ' Note the sense: this returns True on error, and the caller then counts the write as failed.
         readVal = myVal40(ReadDataBuffer, 0)
         If ((readVal And 7) <> 2) Then bErr = True
         Return bErr
@@ -332,29 +332,30 @@ CleanUpAndEscape:
         Return success
     End Function
 
-    Public Sub FlashWrite_File(ByVal filename As String, ByRef Abort As Boolean, Optional ByVal StartByteAddr32 As UInt32 = &H8000000UI, Optional ByVal NumBytes As UInt32 = 0, Optional ByVal bar As System.Windows.Forms.ToolStripProgressBar = Nothing)
+    Public Function FlashWrite_File(ByVal filename As String, ByRef Abort As Boolean, Optional ByVal StartByteAddr32 As UInt32 = &H8000000UI, Optional ByVal NumBytes As UInt32 = 0, Optional ByVal bar As System.Windows.Forms.ToolStripProgressBar = Nothing) As Boolean
         ' StartByteAddr32 is byte addr, not word or any other.
 
         Abort = False
         Dim bytes() As Byte = Nothing
         Dim NumBytesLoaded As UInt32 = 0
         ' A failed load exits before the target is halted or unlocked.
-        If Not LoadFile(filename, bytes, NumBytes, NumBytesLoaded) Then Exit Sub
+        If Not LoadFile(filename, bytes, NumBytes, NumBytesLoaded) Then Return False
         Dim addr32, byteNum, numWords As UInt32
         Dim word32 As UInt32
         Dim success As Boolean
         AhbHalt() ' For writes and SLOW accesses must be disabled.
 
 
-        ' Example: 8 bytes gives 2 words. 10 bytes also gives 2 words, so the last 2 bytes are not
-        ' written.
-        numWords = (NumBytesLoaded + 1) \ 4
+        ' Example: 8 bytes gives 2 words. 10 bytes gives 3 words, the last 2 bytes padded with
+        ' LoadFile's &HFF.
+        numWords = (NumBytesLoaded + 3) \ 4
         success = True
         If Not IsNothing(bar) Then
             bar.Minimum = 0
             bar.Maximum = numWords - 1
         End If
         FlashWrite_Unlock()
+        AhbWriteMemoryWord(Flash_SR, (1 << 2) Or (1 << 4))  ' Clears PGERR and WRPRTERR, so each write sees only its own.
         FlashWrite_Pg(True) ' Enter programming state.
 
 
@@ -383,6 +384,7 @@ AbortedWriting:
 
         FlashWrite_Lock()
         If success Then Debug.Print("All Write OK")
-    End Sub
+        Return success
+    End Function
 
 End Module

@@ -134,7 +134,7 @@ Module Target_interface_module
                 If FileWord <> DestWord(DestWordi + WordI) Then
                     Dim ss As String = ""
                     ss = ss & MainForm.TextMsgDiffFile.Text & file
-                    ss = ss & MainForm.TextMsgDiffAddr.Text & Hex(byteAddr + (DestWordi + WordI) * 4)
+                    ss = ss & MainForm.TextMsgDiffAddr.Text & Hex(byteAddr + WordI * 4)
                     ss = ss & MainForm.TextMsgDiffFlashValue.Text & padhex32(Hex(DestWord(DestWordi + WordI)))
                     ss = ss & MainForm.TextMsgDiffFileValue.Text & padhex32(Hex(FileWord))
                     MsgBox(ss)
@@ -194,7 +194,7 @@ Module Target_interface_module
 
                 If FileWord <> DestWord(DestWordi + WordI) Then
                     Dim ss As String = ""
-                    ss = ss & MainForm.TextMsgNotBlank.Text & Hex(byteAddr + (DestWordi + WordI) * 4)
+                    ss = ss & MainForm.TextMsgNotBlank.Text & Hex(byteAddr + WordI * 4)
                     ss = ss & MainForm.TextMsgNonBlankWord.Text & padhex32(Hex(DestWord(DestWordi + WordI)))
                     MsgBox(ss)
                     Return Nothing 'end with error.
@@ -240,7 +240,7 @@ Module Target_interface_module
         For i = 0 To CountWords - 1 'Less than 4k words.
             SetDr36(0, eDpReg.Rdbuff, eRnw.R)  'read APACC, post-auto increment.
             DestWord(i + DestWordi) = RetDr32()
-            If RetDr3Ack() <> eAck.OkFault Then Return CountWords - 1 'No OK Ack.
+            If RetDr3Ack() <> eAck.OkFault Then Return i 'No OK Ack: word i is not read.
 
             byteAddr += 4   'autoincremented so loadup now for next loop.
             ' Exit For skips the loop's own increment, hence i += 1. From &H20000FF0, i = 3 reads

@@ -75,10 +75,10 @@ Module Utils_module
         bytes = b.Length 'Use the total/minimum of the Bytes in the file and the specified buffer size.
         ' Numbytes 0 means no limit; a smaller Numbytes truncates the array.
         If Numbytes < bytes And Numbytes > 0 Then bytes = Numbytes 'limit.
-        ' ReDim sets the upper bound to bytes, so b holds one extra element, set to &HFF: a
-        ' 100-byte file gives b(0..100).
-        ReDim Preserve b(bytes)
-        b(bytes) = &HFF
+        ' ReDim sets the upper bound to bytes + 2, so b holds three extra elements, set to &HFF,
+        ' that fill out the last word: a 101-byte file gives b(0..103).
+        ReDim Preserve b(bytes + 2)
+        b(bytes) = &HFF : b(bytes + 1) = &HFF : b(bytes + 2) = &HFF
         Return True
     End Function
 End Module

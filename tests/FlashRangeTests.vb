@@ -39,9 +39,12 @@ Public Class FlashRangeTests
                              Program(form, file)
                              Gui.ChooseFile(form.SaveFileDialog1, saved)
                              Assert.Equal("Saved.", form.StatusLabelProgress.Text)
+                             Gui.Messages.Clear()
+                             Gui.ChooseFile(form.SaveFileDialog1, Path.GetDirectoryName(saved))
+                             Assert.Equal(form.TextMsgUnableToWrite.Text & Path.GetDirectoryName(saved), Gui.Messages.Single())
                          End Sub)
-        Dim expected As New List(Of Byte)(IO.File.ReadAllBytes(file).Take(1028))
-        expected.AddRange(Enumerable.Repeat(CByte(&HFF), 2048 - 1028))
+        Dim expected As New List(Of Byte)(IO.File.ReadAllBytes(file))
+        expected.AddRange(Enumerable.Repeat(CByte(&HFF), 2048 - 1030))
         Assert.Equal(expected.ToArray(), IO.File.ReadAllBytes(saved))
     End Sub
 
@@ -72,6 +75,19 @@ Public Class FlashRangeTests
                              Gui.Click(form.ButtonErase)
                              Gui.Click(form.ButtonBlankCheck)
                              Assert.Equal("Range is blank.", form.StatusLabelProgress.Text)
+                             form.TextBoxRangeStart.Text = "08009000"
+                             form.NumericUpDownRangeKb.Value = 1
+                             Gui.Click(form.ButtonErase)
+                             Program(form, file)
+                             form.TextBoxRangeStart.Text = "08008000"
+                             form.NumericUpDownRangeKb.Value = 8
+                             Gui.Messages.Clear()
+                             Gui.Click(form.ButtonBlankCheck)
+                             Assert.Equal(form.TextMsgNotBlank.Text & "8009000" & form.TextMsgNonBlankWord.Text & "13121110", Gui.Messages.Single())
+                             form.TextBoxRangeStart.Text = "08020000"
+                             form.NumericUpDownRangeKb.Value = 1
+                             Gui.Click(form.ButtonErase)
+                             Assert.Equal("Erase failed.", form.StatusLabelProgress.Text)
                          End Sub)
     End Sub
 
@@ -82,6 +98,10 @@ Public Class FlashRangeTests
         Dim b() As Byte = IO.File.ReadAllBytes(other)
         b(1025) = 0
         IO.File.WriteAllBytes(other, b)
+        Dim late As String = Path.GetTempFileName()
+        b = Enumerable.Repeat(CByte(&HFF), 4104).ToArray()
+        b(4100) = 0
+        IO.File.WriteAllBytes(late, b)
         Gui.WithMainForm(Sub(form)
                              Prepare(form)
                              Program(form, file)
@@ -94,6 +114,11 @@ Public Class FlashRangeTests
                              Assert.Equal("Verify failed.", form.StatusLabelProgress.Text)
                              Assert.Equal(form.TextMsgDiffFile.Text & other & form.TextMsgDiffAddr.Text & "8000400" &
                                           form.TextMsgDiffFlashValue.Text & "06050403" & form.TextMsgDiffFileValue.Text & "06050003", Gui.Messages.Single())
+                             form.TextBoxRangeStart.Text = "0800C000"
+                             form.NumericUpDownRangeKb.Value = 5
+                             Gui.Messages.Clear()
+                             Gui.ChooseFile(form.OpenFileDialogVerify, late)
+                             Assert.Contains(form.TextMsgDiffAddr.Text & "800D004" & form.TextMsgDiffFlashValue.Text, Gui.Messages.Single())
                          End Sub)
     End Sub
 
@@ -108,7 +133,10 @@ Public Class FlashRangeTests
                              Gui.Answers.Enqueue("Cancel")
                              Gui.Click(form.ButtonOpenFile)
                              Assert.Equal(New String() {form.TextMsgWarnFirstWordNotErased.Text}, Gui.Messages.ToArray())
-                             Program(form, second)
+                             Gui.Messages.Clear()
+                             Gui.ChooseFile(form.OpenFileDialog1, second)
+                             Assert.Equal("Programming failed.", form.StatusLabelProgress.Text)
+                             Assert.StartsWith("Unable to write to address 0x8000000.", Gui.Messages.Last())
                              Gui.Messages.Clear()
                              Gui.ChooseFile(form.OpenFileDialogVerify, second)
                              Assert.Equal("Verify failed.", form.StatusLabelProgress.Text)

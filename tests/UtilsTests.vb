@@ -3,18 +3,17 @@
 ''' </summary>
 Public Class UtilsTests
     <Fact>
-    Sub LoadFile_PadsWithOneErasedByteAndHonoursTheLimit()
+    Sub LoadFile_PadsTheLastWordWithErasedBytesAndHonoursTheLimit()
         Dim file As String = Path.GetTempFileName()
         IO.File.WriteAllBytes(file, New Byte() {1, 2, 3, 4, 5, 6, 7, 8, 9, 10})
         Dim b() As Byte = Nothing
         Dim n As UInteger
         Assert.True(LoadFile(file, b, 0, n))
         Assert.Equal(10UI, n)
-        Assert.Equal(11, b.Length)
-        Assert.Equal(&HFF, b(10))
+        Assert.Equal(New Byte() {1, 2, 3, 4, 5, 6, 7, 8, 9, 10, &HFF, &HFF, &HFF}, b)
         Assert.True(LoadFile(file, b, 4, n))
         Assert.Equal(4UI, n)
-        Assert.Equal(New Byte() {1, 2, 3, 4, &HFF}, b)
+        Assert.Equal(New Byte() {1, 2, 3, 4, &HFF, &HFF, &HFF}, b)
     End Sub
 
     <Fact>
