@@ -1,0 +1,61 @@
+Partial Class MainForm
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents Timer1 As System.Windows.Forms.Timer
+    Friend WithEvents GroupBoxAmontec As System.Windows.Forms.GroupBox
+    Friend WithEvents Label8 As System.Windows.Forms.Label
+    Friend WithEvents GroupBoxAHB As System.Windows.Forms.GroupBox
+    Friend WithEvents Label9 As System.Windows.Forms.Label
+    Friend WithEvents ButtonGetAhbId As System.Windows.Forms.Button
+    Friend WithEvents ButtonHalt As System.Windows.Forms.Button
+    Friend WithEvents TextBoxAhbApId As System.Windows.Forms.TextBox
+    Friend WithEvents Label11 As System.Windows.Forms.Label
+    Friend WithEvents ButtonRead As System.Windows.Forms.Button
+    Friend WithEvents Label12 As System.Windows.Forms.Label
+    Friend WithEvents TextBoxAddr As System.Windows.Forms.TextBox
+    Friend WithEvents Label14 As System.Windows.Forms.Label
+    Friend WithEvents TextBoxData As System.Windows.Forms.TextBox
+    Friend WithEvents Label13 As System.Windows.Forms.Label
+    Friend WithEvents NumericUpDownBytes As System.Windows.Forms.NumericUpDown
+    Friend WithEvents ButtonGo As System.Windows.Forms.Button
+    Friend WithEvents GroupBoxFlash As System.Windows.Forms.GroupBox
+    Friend WithEvents TextBoxFlashCapacity As System.Windows.Forms.TextBox
+    Friend WithEvents ButtonSize As System.Windows.Forms.Button
+    Friend WithEvents TextBoxDhcsr As System.Windows.Forms.TextBox
+    Friend WithEvents ButtonDhcsr As System.Windows.Forms.Button
+    Friend WithEvents ButtonOpenFile As System.Windows.Forms.Button
+    Friend WithEvents ButtonSaveAs As System.Windows.Forms.Button
+    Friend WithEvents SaveFileDialog1 As System.Windows.Forms.SaveFileDialog
+    Friend WithEvents OpenFileDialog1 As System.Windows.Forms.OpenFileDialog
+    Friend WithEvents ToolTip1 As System.Windows.Forms.ToolTip
+    Friend WithEvents ButtonErase As System.Windows.Forms.Button
+    Friend WithEvents GroupBoxRange As System.Windows.Forms.GroupBox
+    Friend WithEvents NumericUpDownRangeKb As System.Windows.Forms.NumericUpDown
+    Friend WithEvents TextBoxRangeStart As System.Windows.Forms.TextBox
+    Friend WithEvents CheckBoxRangeAll As System.Windows.Forms.CheckBox
+    Friend WithEvents Label16 As System.Windows.Forms.Label
+    Friend WithEvents Label17 As System.Windows.Forms.Label
+    Friend WithEvents StatusStrip1 As System.Windows.Forms.StatusStrip
+    Friend WithEvents StatusLabelProgress As System.Windows.Forms.ToolStripStatusLabel
+    Friend WithEvents StatusLabelGo As System.Windows.Forms.ToolStripStatusLabel
+    Friend WithEvents StatusProgressBar1 As System.Windows.Forms.ToolStripProgressBar
+    Friend WithEvents StatusLabelDllVer As System.Windows.Forms.ToolStripStatusLabel
+    Friend WithEvents ButtonResetDp As System.Windows.Forms.Button
+    Friend WithEvents TextBoxDpStatus As System.Windows.Forms.TextBox
+    Friend WithEvents ButtonDpStatus As System.Windows.Forms.Button
+    Friend WithEvents TextBoxFlashSr As System.Windows.Forms.TextBox
+    Friend WithEvents ButtonFlashSr As System.Windows.Forms.Button
+    Friend WithEvents StatusSplitButton1 As System.Windows.Forms.ToolStripSplitButton
+    Friend WithEvents AbortStatusMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents TextBoxApStatus As System.Windows.Forms.TextBox
+    Friend WithEvents ButtonApStatus As System.Windows.Forms.Button
+    Friend WithEvents GroupBoxRead As System.Windows.Forms.GroupBox
+    Friend WithEvents HelpToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ButtonVerify As System.Windows.Forms.Button
+    Friend WithEvents OpenFileDialogVerify As System.Windows.Forms.OpenFileDialog
+    Friend WithEvents CheckBox1 As System.Windows.Forms.CheckBox
+    Friend WithEvents ButtonBlankCheck As System.Windows.Forms.Button
+    Friend WithEvents CheckBoxRebootHalts As System.Windows.Forms.CheckBox
+    Friend WithEvents LabelRebootHalts As System.Windows.Forms.Label
+
+End Class
