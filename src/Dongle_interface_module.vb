@@ -126,7 +126,7 @@ Module Dongle_interface_module
         WriteDataBuffer(1) = Tmp And &HFF
 
         'write 9 bits in ir
-        ftStatus = MyDll.JTAG_Write(ftHandle, FTC_TRUE, 9, WriteDataBuffer, 2, 2)
+        ftStatus = MyDll.JTAG_Write(ftHandle, FTC_TRUE, 9, WriteDataBuffer, 2, TAP_state.RUN_TEST_IDLE)
     End Sub
     Enum eDpReg     '2 bits
         CtrlStat = 1   'under Dp
@@ -162,7 +162,7 @@ Module Dongle_interface_module
         ' Only the low nibble of this fifth byte carries scan bits; 36 bits need five bytes.
         WriteDataBuffer(4) = Tmp And &HFF
         'write 36 bits in dr
-        ftStatus = MyDll.JTAG_WriteRead(ftHandle, FTC_FALSE, 36, WriteDataBuffer, 5, ReadDataBuffer, NumBytesReturned, 2)
+        ftStatus = MyDll.JTAG_WriteRead(ftHandle, FTC_FALSE, 36, WriteDataBuffer, 5, ReadDataBuffer, NumBytesReturned, TAP_state.RUN_TEST_IDLE)
 
     End Sub
     Function RetDr32() As UInteger

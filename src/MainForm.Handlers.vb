@@ -147,7 +147,7 @@ Partial Public Class MainForm
         Dim NN As Integer
 
         ftStatus = MyDll.JTAG_ClearCmdSequence()
-        ftStatus = MyDll.JTAG_AddReadCmd(False, 64, 2)
+        ftStatus = MyDll.JTAG_AddReadCmd(False, 64, TAP_state.RUN_TEST_IDLE)
 
         If ftStatus = FTC_SUCCESS Then
             ftStatus = MyDll.JTAG_ExecuteCmdSequence(ftHandle, ReadCmdSequenceDataBuffer, NumBytesReturned)
@@ -617,7 +617,7 @@ Partial Public Class MainForm
 
     Private Sub ButtonFlashSr_Click(sender As System.Object, e As System.EventArgs) Handles ButtonFlashSr.Click
         Dim flag32 As UInteger = 0
-        AhbReadMemoryWord(&H4002200CUI, flag32)
+        AhbReadMemoryWord(Flash_SR, flag32)
         TextBoxFlashSr.Text = padhex32(Hex(flag32))
     End Sub
 

@@ -261,10 +261,10 @@ Finished:
         SetDr36(0, eDpReg.Rdbuff, eRnw.R) ' regToWrite=3: don't care, used to kick off the write.
 
 
-        ' The low three bits of the value read back must equal 2 or the write counts as an error.
+        ' The low three bits of the value read back must be the OK ack or the write counts as an error.
         ' Note the sense: this returns True on error, and the caller then counts the write as failed.
         readVal = myVal40(ReadDataBuffer, 0)
-        If ((readVal And 7) <> 2) Then bErr = True
+        If ((readVal And 7) <> eAck.OkFault) Then bErr = True
         Return bErr
     End Function
 

@@ -331,25 +331,24 @@ Module Target_interface_module
         ' Freezes the watchdog before halting, so it does not count while the core is halted.
         ' AhbGo leaves it frozen.
         AhbIwdgState(False)
-        AhbDhcsrOr(1 << 1 Or 1 << 0) 'halt and debug-enable bits
+        AhbDhcsrOr(eDhcsr.C_Halt Or eDhcsr.C_DebugEn)
     End Sub
 
     Public Sub AhbGo()
-        AhbDhcsrAnd(&HFF - (1 << 1))
+        AhbDhcsrAnd(&HFF - eDhcsr.C_Halt)
     End Sub
 
     Public Sub AhbHaltOnResetVector()
-        ' Passing 1 sets DHCSR bit 0 (C_DebugEn), which the DEMCR vector catch needs in order to
-        ' halt the core.
-        AhbDhcsrOr(eDemcrRW.HaltOnCoreReset)
+        ' The DEMCR vector catch needs C_DebugEn in order to halt the core.
+        AhbDhcsrOr(eDhcsr.C_DebugEn)
         'Next, set the reg to Halt on VC_Corereset.
-        Dim u32 As UInt32 = 1
+        Dim u32 As UInt32 = eDemcrRW.HaltOnCoreReset
         ' Writes all of DEMCR: bit 0 set, every other bit cleared.
         AhbWriteMemoryWord(&HE000EDFCUI, u32)
     End Sub
 
     Public Sub AhbGoOnResetVector()
-        AhbDhcsrOr(eDemcrRW.HaltOnCoreReset)
+        AhbDhcsrOr(eDhcsr.C_DebugEn)
         Dim u32 As UInt32 = 0
         ' Clears every DEMCR bit, the reset vector catch included; DHCSR debug enable stays set.
         AhbWriteMemoryWord(&HE000EDFCUI, u32)
@@ -383,7 +382,7 @@ Module Target_interface_module
         ' The low 3 captured bits are the ack, and \ 8 shifts them out. Raw &H102 gives &H20, the
         ' sticky error bit.
         Dim stat As UInt32 = (myVal40(ReadDataBuffer, 0) \ 8) And &HFFFFFFFFL
-        If (stat And &H20UI) <> 0 Then
+        If (stat And eDpCtrlStatus.RW_StickyError) <> 0 Then
             Debug.Print("AhbReadDpStat(): Sticky Error")
         Else
             Debug.Print("AhbReadDpStat(): NO Sticky Error")
