@@ -98,19 +98,19 @@ Partial Public Class MainForm
 
     ' This function Connects to the first dongle
     Private Function Connect() As Boolean
-        Dim j As Long = 0
+        Dim NumDevices As Long = 0
         Connect = False
         ' 100 NUL characters, matching the buffer size of 100 passed to JTAG_GetDeviceNameLocID.
         Dim DeviceName As String = StrDup(100, ChrW(0))
         Dim LocIdVal As Long = 0
         Dim ClockFrequency As Long = 0
 
-        ftStatus = MyDll.JTAG_GetNumDevices(j)
-        If (ftStatus = FTC_SUCCESS) And (j > 0) Then
-            ' Only one or two dongles are handled, and the device at index j - 1 is the one
-            ' opened.
-            If (j <= 2) Then
-                ftStatus = MyDll.JTAG_GetDeviceNameLocID(CInt(j - 1), DeviceName, 100, LocIdVal)
+        ftStatus = MyDll.JTAG_GetNumDevices(NumDevices)
+        If (ftStatus = FTC_SUCCESS) And (NumDevices > 0) Then
+            ' Only one or two dongles are handled, and the device at index NumDevices - 1 is the
+            ' one opened.
+            If (NumDevices <= 2) Then
+                ftStatus = MyDll.JTAG_GetDeviceNameLocID(CInt(NumDevices - 1), DeviceName, 100, LocIdVal)
                 If ftStatus = FTC_SUCCESS Then
                     ftStatus = MyDll.JTAG_OpenEx(DeviceName, CInt(LocIdVal), ftHandle)
                     LabelDeviceName.Text = DeviceName
@@ -127,7 +127,7 @@ Partial Public Class MainForm
                     End If
                     If ftStatus = FTC_SUCCESS Then
                         ' Connect returns True only when exactly one device was found.
-                        If j = 1 Then
+                        If NumDevices = 1 Then
                             Connect = True
                         End If
                     End If
@@ -144,7 +144,6 @@ Partial Public Class MainForm
     Sub Scan()
         Dim v32 As UInteger
         Dim i As Integer
-        Dim NN As Integer
 
         ftStatus = MyDll.JTAG_ClearCmdSequence()
         ftStatus = MyDll.JTAG_AddReadCmd(False, 64, TAP_state.RUN_TEST_IDLE)
@@ -154,7 +153,6 @@ Partial Public Class MainForm
             ' Accepts 4 to 32 bytes in whole words, so 1 to 8 IDs. For example, 12 bytes gives
             ' three entries.
             If NumBytesReturned >= 4 And 0 = (NumBytesReturned And 3) And NumBytesReturned <= 32 Then
-                NN = 0
                 TextBoxScanChain.Text = ""
                 For i = 0 To CInt(NumBytesReturned \ 4 - 1)
                     ' The byte offset i * 4 is at most 28 here, so CByte cannot overflow.
@@ -265,7 +263,6 @@ Partial Public Class MainForm
         GroupBoxTarget.Enabled = (TextBoxScanChain.Text.Length > 10 AndAlso _
                                    (TextBoxScanChain.Text.StartsWith("1 ") And _
                                       TextBoxScanChain.Text.Substring(7, 3).Contains("477")))
-        Dim _3f As Boolean = TextBoxScanChain.Text.Contains("3F0F0F0F")
         ' Scan stays possible only while the chain text is empty; Disconnect clears it.
         ButtonScan.Enabled = (TextBoxScanChain.Text = "")
         CheckBoxRebootHalts.Enabled = Opened And (Not ButtonScan.Enabled)
@@ -301,7 +298,7 @@ Partial Public Class MainForm
         ' Holds 262145 words, so the byte count divided by 4 must not exceed that.
         Dim v(262144) As UInteger
         Dim j As Integer
-        Dim va As Long = unhex(TextBoxAddr.Text)
+        Dim StartAddr As Long = unhex(TextBoxAddr.Text)
         My.Settings.ReadStart = TextBoxAddr.Text
         StatusProgressBar1.Value = 0
 
@@ -311,22 +308,22 @@ Partial Public Class MainForm
 
         StatusProgressBar1.Maximum = CInt(NumWords)
         Me.Cursor = Cursors.WaitCursor
-        AhbReadMemoryWords(va, CInt(NumWords), v, AbortBar, StatusProgressBar1)
+        AhbReadMemoryWords(StartAddr, CInt(NumWords), v, AbortBar, StatusProgressBar1)
         Me.Cursor = Cursors.Default
-        Dim x As New StringBuilder("")
+        Dim DataText As New StringBuilder("")
         For j = 0 To CInt(NumWords - 1)
-            ' Four words per line, each line prefixed by its address. For example, va = &H08000000
-            ' and j = 4 gives 08000010.
+            ' Four words per line, each line prefixed by its address. For example, StartAddr =
+            ' &H08000000 and j = 4 gives 08000010.
             If (j Mod 4) = 0 Then
                 If j <> 0 Then
-                    x.Append(vbCrLf)
+                    DataText.Append(vbCrLf)
                 End If
-                x.Append(padhex32(Hex(va + (j * 4))) + ":")
+                DataText.Append(padhex32(Hex(StartAddr + (j * 4))) + ":")
             End If
-            x.Append(padhex32(Hex(CUInt(v(j)))) + " ")
+            DataText.Append(padhex32(Hex(v(j))) + " ")
         Next
         GroupBoxDongle.Enabled = True
-        TextBoxData.Text = x.ToString
+        TextBoxData.Text = DataText.ToString
         ' AbortBar is set by the status menu item while the read is running.
         StatusLabelProgress.Text = CStr(IIf(AbortBar, TextMsgReadAborted.Text, TextMsgReadOK.Text))
     End Sub
@@ -497,11 +494,11 @@ Partial Public Class MainForm
     Private Sub ButtonProgramFile_Click(sender As Object, e As EventArgs) Handles ButtonOpenFile.Click
         ' strong warn and confirm to erase first if needed.
 
-        Dim vv0 As UInteger = 0
+        Dim FirstWord As UInteger = 0
         ' Flash reads &HFFFFFFFF when erased, so any other first word means the range likely needs
         ' erasing.
-        AhbReadMemoryWord(CUInt(unhex(TextBoxRangeStart.Text)), vv0)
-        If &HFFFFFFFFUI <> vv0 Then
+        AhbReadMemoryWord(CUInt(unhex(TextBoxRangeStart.Text)), FirstWord)
+        If &HFFFFFFFFUI <> FirstWord Then
             If MsgBoxResult.Cancel = MsgBox(TextMsgWarnFirstWordNotErased.Text, MsgBoxStyle.OkCancel) Then
 
                 Exit Sub
@@ -520,12 +517,11 @@ Partial Public Class MainForm
 
     Private Sub WriteFlash(ByVal filename As String)
         ' before starting a new operation it is convenient (when not assuming some other order) to idle the 'operation' setting.
-        Operation = Operations.Idle
+        Operation = operations.Idle
         Dim DiskFileLengthBytes As UInteger
-        Dim FFF As System.IO.FileInfo = My.Computer.FileSystem.GetFileInfo(filename)
-        DiskFileLengthBytes = CUInt(FFF.Length)
+        Dim DiskFile As System.IO.FileInfo = My.Computer.FileSystem.GetFileInfo(filename)
+        DiskFileLengthBytes = CUInt(DiskFile.Length)
         ' for now, let's not write over any other part of the flash... 
-        Dim NumKBytes As Integer
         Dim RangeProgramByteCapacity As UInteger = CType(NumericUpDownRangeKb.Value * 1024, UInteger)
         Dim Msg1 As String
         Dim Msg2 As String
@@ -534,10 +530,9 @@ Partial Public Class MainForm
         If RangeProgramByteCapacity < DiskFileLengthBytes Then
             DiskFileLengthBytes = RangeProgramByteCapacity
         End If
-        NumKBytes = CInt((DiskFileLengthBytes + 1024 - 1) \ 1024)
         ' Lengths of 0 or more than 1048576 bytes (1 MiB) are refused.
         If 0UI = DiskFileLengthBytes Or DiskFileLengthBytes > (2UI * 512 * 1024) Then
-            MsgBox(TextMsgCantProgramBadFile.Text + FFF.Name)
+            MsgBox(TextMsgCantProgramBadFile.Text + DiskFile.Name)
             Exit Sub
         End If
 
@@ -564,8 +559,8 @@ Partial Public Class MainForm
 
     Private Sub ButtonErase_Click(sender As Object, e As EventArgs) Handles ButtonErase.Click
         Dim RangeAddressStart As UInteger = CUInt(unhex(TextBoxRangeStart.Text))
-        ' This value is in kilobytes, not bytes, and CUShort limits it to 65535.
-        Dim RangeKbBytes As UInteger = CUInt(NumericUpDownRangeKb.Value)
+        ' CUShort below limits it to 65535.
+        Dim RangeKb As UInteger = CUInt(NumericUpDownRangeKb.Value)
 
         If (MsgBox(TextMsgEraseRange.Text, MsgBoxStyle.OkCancel) = MsgBoxResult.Cancel) Then
             Exit Sub
@@ -577,7 +572,7 @@ Partial Public Class MainForm
         StatusStrip1.Refresh()
         GroupBoxDongle.Enabled = False
         Me.Cursor = Cursors.WaitCursor
-        Dim Erased As Boolean = FlashWrite_EraseRange(RangeAddressStart, CUShort(RangeKbBytes), AbortBar, StatusProgressBar1)
+        Dim Erased As Boolean = FlashWrite_EraseRange(RangeAddressStart, CUShort(RangeKb), AbortBar, StatusProgressBar1)
         Me.Cursor = Cursors.Default
         GroupBoxDongle.Enabled = True
         StatusLabelProgress.Text = CStr(IIf(AbortBar, TextMsgEraseAborted.Text, IIf(Erased, TextMsgErasedOK.Text, TextMsgEraseFail.Text)))
