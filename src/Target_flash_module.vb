@@ -68,7 +68,7 @@ Module Target_flash_module
         For ms1 As Integer = 1 To ms
             AhbReadMemoryWord(Flash_SR, flashSr32)
             ' Lowest bit, "BSY", is the only thing of interest.
-            If ((flashSr32) And (1)) = 0 Then GoTo Finished
+            If (flashSr32 And 1) = 0 Then GoTo Finished
             Threading.Thread.Sleep(1)
         Next ms1
 Finished:
@@ -139,7 +139,6 @@ Finished:
     Private Function FlashWrite_EraseBlock_Once(ByVal ByteAddr32 As UInt32) As Boolean
         ' Erases the page at address.
 
-        Dim nBytePerPage As Integer = 1024
         FlashWrite_Unlock()
 
         Dim fcr As UInt32 = 0
@@ -151,7 +150,7 @@ Finished:
         Dim flashSr32 As UInt32 = FlashWrite_WaitReady(50)
         ' The flag is cleared by writing a 1 to it. Only bit 2 is written, so no other flag is
         ' touched.
-        If (flashSr32 And ((1 << 2))) = ((1 << 2)) Then
+        If (flashSr32 And (1 << 2)) = (1 << 2) Then
             Dim flashSrClearErrors2 As UInt32 = (1 << 2)  ' Zero the sticky flag.
             AhbWriteMemoryWord(Flash_SR, flashSrClearErrors2)
             ' No debug log entry
@@ -161,7 +160,7 @@ Finished:
 
 
         ' Bail out if BSY, bit 2 or bit 4 is still set after the clear.
-        If ((flashSr32 And (((1 << 0)) Or ((1 << 2)) Or ((1 << 4)))) <> 0) Then
+        If (flashSr32 And ((1 << 0) Or (1 << 2) Or (1 << 4))) <> 0 Then
             Debug.Print("FlashWrite_EraseBlock_Once:Fail1 FLASH_SR=0x" & Hex(flashSr32) & " CR=0x" & Hex(fcr))
             Return False
         End If
@@ -175,7 +174,7 @@ Finished:
         AhbWriteMemoryWord(Flash_CR, fcr)
 
         flashSr32 = FlashWrite_WaitReady(50)
-        If ((flashSr32 And (((1 << 0) Or (1 << 2) Or (1 << 4)))) <> 0) Then
+        If (flashSr32 And ((1 << 0) Or (1 << 2) Or (1 << 4))) <> 0 Then
             Debug.Print("FlashWrite_EraseBlock_Once:Fail2 FLASH_SR=0x" & Hex(flashSr32))
             Return False
         End If
@@ -201,7 +200,7 @@ Finished:
 
         ' Start by checking no error in the SR.
         Dim flashSr32 As UInt32 = FlashWrite_WaitReady(50)
-        If (flashSr32 And ((1 << 2))) = ((1 << 2)) Then
+        If (flashSr32 And (1 << 2)) = (1 << 2) Then
             Dim flashSrClearErrors2 As UInt32 = (1 << 2)  ' Zero the sticky flag.
             AhbWriteMemoryWord(Flash_SR, flashSrClearErrors2)
             ' No debug log entry
@@ -210,7 +209,7 @@ Finished:
         flashSr32 = FlashWrite_WaitReady(50)
 
 
-        If ((flashSr32 And (((1 << 0)) Or ((1 << 2)) Or ((1 << 4)))) <> 0) Then
+        If (flashSr32 And ((1 << 0) Or (1 << 2) Or (1 << 4))) <> 0 Then
             Debug.Print("FlashWrite_EraseBlock_Once:Fail1 FLASH_SR=0x" & Hex(flashSr32) & " CR=0x" & Hex(fcr))
             Return False
         End If
@@ -232,7 +231,7 @@ Finished:
         Debug.Print("OEO3: cr=" & Hex(memWord32) & " should be 0x20+ [ OptEr (Erase option)]")
 
         flashSr32 = FlashWrite_WaitReady(50)
-        If ((flashSr32 And (((1 << 0) Or (1 << 2) Or (1 << 4)))) <> 0) Then
+        If (flashSr32 And ((1 << 0) Or (1 << 2) Or (1 << 4))) <> 0 Then
             Debug.Print("FlashWrite_EraseBlock_Once:Fail2 FLASH_SR=0x" & Hex(flashSr32))
             Return False
         End If
@@ -272,7 +271,6 @@ Finished:
     ''' No acknowledge is read back here, so this always returns False.
     ''' </summary>
     Public Function ANewWriteMemory1HalfWord(ByVal byteAddr32 As UInt32, ByRef Data32 As UInt32) As Boolean
-        Dim bErr As Boolean = False
         SetIr9(eBScIr5.BYPASS, eDbgIr4.DPACC) ' Stable even if not most first.
         SetDr36(0, eDpReg.ApSelect, eRnw.W)
         SetIr9(eBScIr5.BYPASS, eDbgIr4.APACC) ' Stable even if not most first.
@@ -280,7 +278,7 @@ Finished:
         SetDr36(&HA3000001L, eDpReg.Reserved, eRnw.W) ' Half-word size.
         SetDr36(byteAddr32, eDpReg.CtrlStat, eRnw.W) ' regToWrite=2:TAR
         SetDr36(Data32, eDpReg.Rdbuff, eRnw.W) ' regToWrite=1:Data16 to write.
-        Return (bErr)
+        Return False
     End Function
 
     ''' <summary>

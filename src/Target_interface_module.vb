@@ -70,7 +70,7 @@ Module Target_interface_module
             ' is checked and cleared after every block.
             If (AhbReadDpStat() And eDpCtrlStatus.RW_StickyError) <> 0 Then
                 AhbClearStickyError()
-                MsgBox(MainForm.TextMsgIllegalAddr.Text & "", MsgBoxStyle.OkOnly, "Access range...")
+                MsgBox(MainForm.TextMsgIllegalAddr.Text, MsgBoxStyle.OkOnly, "Access range...")
                 Return 0  ' beware of abort?
             End If
 
@@ -150,8 +150,7 @@ Module Target_interface_module
 
         If Not IsNothing(bar) And Not Abort Then bar.Value = bar.Maximum
         If Not Abort Then
-            Dim ss As String = MainForm.TextMsgNoDiffs.Text & file
-            MsgBox(ss)
+            MsgBox(MainForm.TextMsgNoDiffs.Text & file)
         End If
         ' Also returned after an abort, without the no-differences message.
         Return UInt32.MaxValue '0xFFFF_FFFF as success flag.
@@ -169,9 +168,8 @@ Module Target_interface_module
         Dim WordsRead As UInt16 ' Number actually read
         Dim DestWordi As UInt32 = &H0
         Dim WordI As UInt32 = &H0
-        Dim BuffAdd As UInt32 = &H0
         Dim ReadCountWords As Int64 = CountWords
-        Dim FileWord As UInt32 = Nothing
+        Dim ErasedWord As UInt32 = Nothing
 
         If Not IsNothing(bar) Then bar.Value = bar.Minimum
         Abort = False
@@ -180,7 +178,7 @@ Module Target_interface_module
 
             If (AhbReadDpStat() And eDpCtrlStatus.RW_StickyError) <> 0 Then
                 AhbClearStickyError()
-                MsgBox(MainForm.TextMsgIllegalAddr.Text & "")
+                MsgBox(MainForm.TextMsgIllegalAddr.Text)
                 Return Nothing
             End If
 
@@ -189,10 +187,9 @@ Module Target_interface_module
             If Abort Then Exit Do
 
             For WordI = 0 To WordsRead - 1
-                BuffAdd = (DestWordi + WordI) * 4
-                FileWord = UInt32.MaxValue  'Read is only OK if flash is/was erased=1.
+                ErasedWord = UInt32.MaxValue  'Read is only OK if flash is/was erased=1.
 
-                If FileWord <> DestWord(DestWordi + WordI) Then
+                If ErasedWord <> DestWord(DestWordi + WordI) Then
                     Dim ss As String = ""
                     ss = ss & MainForm.TextMsgNotBlank.Text & Hex(byteAddr + WordI * 4)
                     ss = ss & MainForm.TextMsgNonBlankWord.Text & padhex32(Hex(DestWord(DestWordi + WordI)))
@@ -303,24 +300,24 @@ Module Target_interface_module
     ''' writes &amp;HA05F0003. Returns DHCSR as read back.
     ''' </summary>
     Public Function AhbDhcsrOr(ByVal Data8Ctrl_Or As Byte) As UInt32 ' ie. sets a CTRL bit in DHCSR.
-        Dim currUpperCtrl As UInt32 = AhbReadDhcsr()
+        Dim currDhcsr As UInt32 = AhbReadDhcsr()
         'Sets the given bits in the L.S.byte (P268), keeping the current ones.
-        Dim Data32 As UInt32 = (eDhcsr.WRITE_KEY Or (currUpperCtrl And &H2FUL) Or Data8Ctrl_Or)
+        Dim Data32 As UInt32 = (eDhcsr.WRITE_KEY Or (currDhcsr And &H2FUL) Or Data8Ctrl_Or)
         AhbWriteMemoryWord(AddrDhcsr, Data32)
-        currUpperCtrl = AhbReadDhcsr()
-        Return currUpperCtrl
+        currDhcsr = AhbReadDhcsr()
+        Return currDhcsr
     End Function
 
     Private Function AhbDhcsrAnd(ByVal Data8Ctrl_And As Byte) As UInt32 ' ie. clrs a CTL bit in DHCSR.
         ' NB: AHB should _always_ be read/modify/write, for consistency,
         ' Along with the AhbDhcsrOr() function above.
-        Dim currUpperCtrl As UInt32 = AhbReadDhcsr()
+        Dim currDhcsr As UInt32 = AhbReadDhcsr()
         ' And binds tighter than Or, so the mask applies only to the control bits and WRITE_KEY
         ' stays whole. AhbGo passes &HFD: current &H00030003 writes &HA05F0001.
-        Dim Data32 As UInt32 = (eDhcsr.WRITE_KEY Or (currUpperCtrl And &H2FUL) And Data8Ctrl_And)
+        Dim Data32 As UInt32 = (eDhcsr.WRITE_KEY Or (currDhcsr And &H2FUL) And Data8Ctrl_And)
         AhbWriteMemoryWord(AddrDhcsr, Data32)
-        currUpperCtrl = AhbReadDhcsr()
-        Return currUpperCtrl
+        currDhcsr = AhbReadDhcsr()
+        Return currDhcsr
     End Function
 
     Public Function AhbIshalted() As Boolean
@@ -441,20 +438,15 @@ Module Target_interface_module
         ' &HFC.
         SetDr36(&HF0, eDpReg.ApSelect, eRnw.W) 'Select the AP ID register bank.
 
-        Dim DummyR As UInt32 = RetDr32() 'dummy read.
-
         SetIr9(eBScIr5.BYPASS, eDbgIr4.APACC) 'switch to APACC-DR
 
         SetDr36(0, eDpReg.Rdbuff, eRnw.R)
 
+        SetDr36(0, eDpReg.Rdbuff, eRnw.R)
         Dim ApidR As UInt32 = RetDr32()
 
-        SetDr36(0, eDpReg.Rdbuff, eRnw.R)
-        Dim Next10r As UInt32 = RetDr32()
-        Dim NextR As UInt32 = RetDr32()
-
         ' GetApIdName needs the 8-digit string that padhex32 gives.
-        Dim ApidStr As String = padhex32(Hex(NextR))
+        Dim ApidStr As String = padhex32(Hex(ApidR))
 
         TargetIdStr = " " & ApidStr & "  " & GetApIdName(ApidStr)
 

@@ -3,7 +3,7 @@ Module Utils_module
     ''' Pads Hex to two digits: 5 gives "05".
     ''' </summary>
     Public Function myHex8(ByVal u8 As Byte) As String
-        Dim r As String = "0" & (Hex(u8))
+        Dim r As String = "0" & Hex(u8)
         myHex8 = Right(r, 2)
     End Function
     ''' <summary>
@@ -11,7 +11,6 @@ Module Utils_module
     ''' 56 34 12 gives "12345678".
     ''' </summary>
     Public Function myHex32(ByVal u8() As Byte, ByVal startIndexLSB As Byte) As String
-        myHex32 = ""
         Dim i As Integer = startIndexLSB
         myHex32 = myHex8(u8(i + 3)) & myHex8(u8(i + 2)) & myHex8(u8(i + 1)) & myHex8(u8(i + 0))
     End Function
@@ -64,7 +63,6 @@ Module Utils_module
 
     Public Function LoadFile(ByVal filename As String, ByRef b() As Byte, ByVal Numbytes As UInt32, ByRef bytes As UInt32) _
     As Boolean
-        bytes = Nothing
         Dim FileI As System.IO.FileInfo = My.Computer.FileSystem.GetFileInfo(filename)
         bytes = FileI.Length
         If bytes = 0 Or 1024 * 1024 < bytes Then
