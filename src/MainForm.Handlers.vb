@@ -673,7 +673,7 @@ Partial Public Class MainForm
         Dim Done As Boolean = OptWrite_EraseBlock()
         If Done And Not CheckBoxFlashProtectRead.Checked Then
             OptWrite_Pg(True)
-            ANewWriteMemory1HalfWord(&H1FFFF800UI, &HA5UI)
+            AhbWriteMemory1HalfWord(&H1FFFF800UI, &HA5UI)
             OptWrite_Pg(False)
         End If
         FlashWrite_Lock()

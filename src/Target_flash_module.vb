@@ -101,7 +101,7 @@ Finished:
     Private Function FlashWrite_2HalfWords_Once(ByVal ByteAddr32 As UInt32, ByVal Data32 As UInt32) As Boolean
         ' Byte addr (not the 16-bit res addr).
         Dim flashSr32 As UInt32
-        Dim bErr As Boolean = ANewWriteMemory2HalfWords(ByteAddr32, Data32)
+        Dim bErr As Boolean = AhbWriteMemory2HalfWords(ByteAddr32, Data32)
         flashSr32 = FlashWrite_WaitReady()
         ' Success needs an OK acknowledge, BSY cleared within the default 4 polls, and neither
         ' PGERR (bit 2) nor WRPRTERR (bit 4) set.
@@ -244,7 +244,7 @@ Finished:
     End Function
 
 
-    Private Function ANewWriteMemory2HalfWords(ByVal byteAddr32 As UInt32, ByRef Data32 As UInt32) As Boolean
+    Private Function AhbWriteMemory2HalfWords(ByVal byteAddr32 As UInt32, ByRef Data32 As UInt32) As Boolean
         ' Same as ...1halfWord() except these two invocations.
         Dim readVal As Int64
         Dim bErr As Boolean = False
@@ -270,7 +270,7 @@ Finished:
     ''' <summary>
     ''' No acknowledge is read back here, so this always returns False.
     ''' </summary>
-    Public Function ANewWriteMemory1HalfWord(ByVal byteAddr32 As UInt32, ByRef Data32 As UInt32) As Boolean
+    Public Function AhbWriteMemory1HalfWord(ByVal byteAddr32 As UInt32, ByRef Data32 As UInt32) As Boolean
         SetIr9(eBScIr5.BYPASS, eDbgIr4.DPACC) ' Stable even if not most first.
         SetDr36(0, eDpReg.ApSelect, eRnw.W)
         SetIr9(eBScIr5.BYPASS, eDbgIr4.APACC) ' Stable even if not most first.
